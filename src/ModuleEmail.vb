@@ -84,6 +84,7 @@ Public Module ModuleEmail
     Public Function FindeKunde(email As String) As Integer
         Try
             Dim mail As String = ExtractFirstEmail(email)
+            If mail = "" Then Return -1
             Dim Query1 As String = $"Select IDNR FROM ofAdressen WHERE Email Like '%{mail}%'"
             Dim idnr As Integer = FirstRow(Query1)
             If idnr > 0 Then Return idnr
