@@ -13,12 +13,8 @@ Public Class LibraryTests
             RunSQL(New MySqlCommand(Query1))
         Next
         Directory.CreateDirectory(ExportPath)
-        SetzeExportPath(ExportPath)
-    End Sub
-
-    Private Sub SetzeExportPath(Wert As String)
-        Dim Command1 As New MySqlCommand("replace into ofVars (Name, Wert) values ('ExportPathEmails', @Wert)")
-        Command1.Parameters.AddWithValue("Wert", Wert)
+        Dim Command1 As New MySqlCommand("insert into ofVars (Name, Wert) values ('ExportPathEmails', @Wert)")
+        Command1.Parameters.AddWithValue("Wert", ExportPath)
         RunSQL(Command1)
         ClearCache()
     End Sub
@@ -66,8 +62,7 @@ Public Class LibraryTests
     <Fact>
     Public Sub ExportPathIsKeptUntilClearCache()
         Assert.Equal(ExportPath, SelektiereExportPath("Emails"))
-        Dim Command1 As New MySqlCommand("update ofVars set Wert = 'anders'")
-        RunSQL(Command1)
+        RunSQL(New MySqlCommand("update ofVars set Wert = 'anders'"))
         Assert.Equal(ExportPath, SelektiereExportPath("Emails"))
         ClearCache()
         Assert.Equal("anders", SelektiereExportPath("Emails"))
