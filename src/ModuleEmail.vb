@@ -22,15 +22,16 @@ Public Module ModuleEmail
         If count > 0 Then Return False
         Dim Query2 As String = "insert into ofEmails (MessageId, Idnr, Subject, Mailtext, EmailFrom, EmailTo, DateReceived) 
         values (@MessageId, @Idnr, @Subject, @Mailtext, @EmailFrom, @EmailTo, @DateReceived)"
-        Dim Command2 As New MySql.Data.MySqlClient.MySqlCommand(Query2)
-        Command2.Parameters.AddWithValue("@MessageId", messageId)
-        Command2.Parameters.AddWithValue("@Idnr", idnr)
-        Command2.Parameters.AddWithValue("@Subject", msg.Subject)
-        Command2.Parameters.AddWithValue("@Mailtext", msg.Mailtext)
-        Command2.Parameters.AddWithValue("@EmailFrom", msg.EmailFrom)
-        Command2.Parameters.AddWithValue("@EmailTo", msg.EmailTo)
-        Command2.Parameters.AddWithValue("@DateReceived", msg.DateReceived)
-        RunSQL(Command2)
+        Using Command2 As New MySql.Data.MySqlClient.MySqlCommand(Query2)
+            Command2.Parameters.AddWithValue("@MessageId", messageId)
+            Command2.Parameters.AddWithValue("@Idnr", idnr)
+            Command2.Parameters.AddWithValue("@Subject", msg.Subject)
+            Command2.Parameters.AddWithValue("@Mailtext", msg.Mailtext)
+            Command2.Parameters.AddWithValue("@EmailFrom", msg.EmailFrom)
+            Command2.Parameters.AddWithValue("@EmailTo", msg.EmailTo)
+            Command2.Parameters.AddWithValue("@DateReceived", msg.DateReceived)
+            RunSQL(Command2)
+        End Using
         Return True
     End Function
     ''' <summary>
@@ -85,9 +86,13 @@ Public Module ModuleEmail
         Try
             Dim mail As String = ExtractFirstEmail(email)
             If mail = "" Then Return -1
-            Dim Query1 As String = $"Select IDNR FROM ofAdressen WHERE Email Like '%{mail}%'"
-            Dim idnr As Integer = FirstRow(Query1)
-            If idnr > 0 Then Return idnr
+            Dim Query1 As String = "Select IDNR FROM ofAdressen WHERE Email = @Email"
+            Using Command1 As New MySql.Data.MySqlClient.MySqlCommand(Query1)
+                Command1.Parameters.AddWithValue("Email", mail)
+                Dim dt1 As DataTable = OpenRecordsetInMemory(Command1)
+                Dim idnr As Integer = If(dt1.Rows.Count > 0, dt1.Rows(0)(0), 0)
+                If idnr > 0 Then Return idnr
+            End Using
             Return -1
         Catch ex As Exception
             HandleAppError(ex, , False)

@@ -34,6 +34,7 @@ Public Class LibraryTests
     Public Sub FindeKundeMatchesTheFirstAddressOnly()
         Assert.Equal(101, FindeKunde("Kunde <kunde@example.com>, x@example.org"))
         Assert.Equal(-1, FindeKunde("x@example.org"))
+        Assert.Equal(-1, FindeKunde("unde@example.com"))
         Assert.Equal(-1, FindeKunde(""))
     End Sub
 
