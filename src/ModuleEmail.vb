@@ -41,9 +41,9 @@ Public Module ModuleEmail
     Public Function EmailAlsDokumentSpeichern(mail As Email) As Boolean
         Try
             Dim ExportPath As String = SelektiereExportPath("Emails")
-            Dim idnr As String = FindeKunde(mail.EmailTo)
+            Dim idnr As Integer = FindeKunde(mail.EmailTo)
             ' FindeKunde gives -1 when no customer matches, so a negative value means not found.
-            If CInt(idnr) < 0 Then Return False
+            If idnr < 0 Then Return False
             ' Without a MessageId a new Guid is used as the file name, and it is also written back
             ' onto the mail object.
             If mail.MessageId Is Nothing Then mail.MessageId = Guid.NewGuid().ToString()
