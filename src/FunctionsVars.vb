@@ -11,8 +11,7 @@ Public Module FunctionsVars
         If Not ExportPaths.ContainsKey(Typ) Then
             Using Command1 As New MySqlCommand("select Wert from ofVars where Name=@Name")
                 Command1.Parameters.AddWithValue("Name", "ExportPath" & Typ)
-                Dim dt1 As DataTable = OpenRecordsetInMemory(Command1)
-                ExportPaths(Typ) = If(dt1.Rows.Count > 0, dt1.Rows(0)("Wert").ToString(), "")
+                ExportPaths(Typ) = If(FirstRow(Command1), "").ToString()
             End Using
         End If
         Return ExportPaths(Typ)

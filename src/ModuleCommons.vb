@@ -31,14 +31,18 @@ Public Module ModuleCommons
         End Using
     End Sub
 
+    Public Function FirstRow(Query As String) As Object
+        Using Command1 As New MySqlCommand(Query)
+            Return FirstRow(Command1)
+        End Using
+    End Function
+
     ''' <summary>
     ''' The first column of the first row; Nothing when there is no row.
     ''' </summary>
-    Public Function FirstRow(Query As String) As Object
-        Using Command1 As New MySqlCommand(Query)
-            Dim dt1 As DataTable = OpenRecordsetInMemory(Command1)
-            If dt1.Rows.Count = 0 Then Return Nothing
-            Return dt1.Rows(0)(0)
-        End Using
+    Public Function FirstRow(Command As MySqlCommand) As Object
+        Dim dt1 As DataTable = OpenRecordsetInMemory(Command)
+        If dt1.Rows.Count = 0 Then Return Nothing
+        Return dt1.Rows(0)(0)
     End Function
 End Module

@@ -89,8 +89,7 @@ Public Module ModuleEmail
             Dim Query1 As String = "Select IDNR FROM ofAdressen WHERE Email = @Email"
             Using Command1 As New MySql.Data.MySqlClient.MySqlCommand(Query1)
                 Command1.Parameters.AddWithValue("Email", mail)
-                Dim dt1 As DataTable = OpenRecordsetInMemory(Command1)
-                Dim idnr As Integer = If(dt1.Rows.Count > 0, dt1.Rows(0)(0), 0)
+                Dim idnr As Integer = FirstRow(Command1)
                 If idnr > 0 Then Return idnr
             End Using
             Return -1
